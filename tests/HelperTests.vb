@@ -64,4 +64,23 @@ Public Class HelperTests
         Assert.Equal(New String("x"c, 1023), ReadIni(ini, "setup", "long", "none"))
     End Sub
 
+    <Fact>
+    Public Sub AddIconCopiesArtworkAndRunsTheHostTool()
+        Dim package As String = NewPackage()
+        Directory.CreateDirectory(Path.Combine(package, "artwork"))
+        File.WriteAllText(Path.Combine(package, "artwork", "one.bmp"), "1")
+        File.WriteAllText(Path.Combine(package, "artwork", "two.bmp"), "2")
+        writeIni(Path.Combine(package, "setup.ini"), "setup", "isCopy", "TRUE")
+        writeIni(Path.Combine(package, "setup.ini"), "setup", "destination", Path.Combine(package, "dest"))
+        writeIni(Path.Combine(package, "setup.ini"), "setup", "addIcon", "TRUE")
+
+        Assert.Equal(0, RunHelper(package))
+
+        ' Mono keeps the drive letter of C:\fp\swdir as a folder in the current directory.
+        Dim artwork As String = Path.Combine(package, "C:", "fp", "swdir", "Content", "Toolbar Artwork")
+        Assert.True(File.Exists(Path.Combine(artwork, "one.bmp")))
+        Assert.True(File.Exists(Path.Combine(artwork, "two.bmp")))
+        Assert.Contains(package & "\xml\icon.xml", File.ReadAllText(Path.Combine(package, "XmlJustify.log")))
+    End Sub
+
 End Class
