@@ -10,7 +10,7 @@ Public Class SelriLin
     Dim appPath As String = System.Environment.CurrentDirectory
     Dim isCopy, setupFile, destination, addIcon As String
     
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub SelriLin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Visible = True
 
         isCopy = ReadIni(appPath & "\setup.ini", "setup", "isCopy", "")
